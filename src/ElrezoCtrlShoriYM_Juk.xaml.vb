@@ -85,7 +85,7 @@ Public Class ElrezoCtrlShoriYM_Juk
     ' 初期表示の処理月をセット
     Private Sub SetInitialShoriMonth()
         ' データコネクション
-        Dim con As New DataConnection(ElrezoBaseLibrary.ElrezoConnectionInfo.ConnectionStringJuk)
+        Dim con As New DataConnection(CKRBASELIBRARY.ELREZOConnectionInfo.ConnectionStringJuk)
         Dim sql As String
         Dim iShoriMonth As Integer
 
@@ -119,7 +119,7 @@ Public Class ElrezoCtrlShoriYM_Juk
     ' JF000の現在月数を更新
     Private Sub UpdateShoriMonth()
         ' データコネクション
-        Dim con As New DataConnection(ElrezoBaseLibrary.ElrezoConnectionInfo.ConnectionStringJuk)
+        Dim con As New DataConnection(CKRBASELIBRARY.ELREZOConnectionInfo.ConnectionStringJuk)
         Dim sql As String
         Dim jf000Table As DataTable
 
