@@ -38,6 +38,7 @@ Public Class ElrezoPasswordDaialog
             ' The window closes only when every check passes; after a failed check it stays open
             ' for correction.
             If CheckInputs() Then
+                NewPassword = xtxtPassword.Password
                 CheckEditMode()
             End If
         Catch ex As Exception
