@@ -2,7 +2,7 @@
 -- CF000 (eras) is read through ConnectionStringCom, KF02 and KF03 through ConnectionStringKei,
 -- JF000 through ConnectionStringJuk; all three may point at the one database this script fills.
 
--- 年号: slot n holds an era's name, the Western year of its year 0, and its date range (yyyymmdd).
+-- CF000, eras: slot n holds an era's name, the Western year of its year 0, and its date range (yyyymmdd).
 CREATE TABLE CF000 (
     ID int NOT NULL PRIMARY KEY,
     年号1年号名称 nvarchar(10), 年号1西暦変換数値 int, 年号1西暦日付範囲開始年月日 int, 年号1西暦日付範囲終了年月日 int,
@@ -12,7 +12,7 @@ CREATE TABLE CF000 (
     年号5年号名称 nvarchar(10), 年号5西暦変換数値 int, 年号5西暦日付範囲開始年月日 int, 年号5西暦日付範囲終了年月日 int
 );
 
--- 経理: the processing month (1 to 12) of each system, the planned-cost month, and the fiscal year's first month (yyyymm).
+-- KF02: the processing month (1 to 12) of each system, the planned-cost month, and the fiscal year's first month (yyyymm).
 CREATE TABLE KF02 (
     ID int NOT NULL PRIMARY KEY,
     現在月数システム1 int, 現在月数システム2 int, 現在月数システム3 int,
@@ -22,13 +22,13 @@ CREATE TABLE KF02 (
     期首年月 int
 );
 
--- 未払科目
+-- KF03: the unpaid-expense subjects.
 CREATE TABLE KF03 (
     科目番号 int NOT NULL PRIMARY KEY,
     科目名称 nvarchar(40)
 );
 
--- 受給: the processing month (1 to 12) and the fiscal year's first month (yyyymm).
+-- JF000: the processing month (1 to 12) and the fiscal year's first month (yyyymm).
 CREATE TABLE JF000 (
     ID int NOT NULL PRIMARY KEY,
     現在月数 int,

@@ -48,7 +48,7 @@ Public MustInherit Class ShoriYmComboDataSource
 End Class
 
 ''' <summary>
-''' 経理の処理月(KF02)
+''' KF02の処理月
 ''' </summary>
 Public Class KeiriShoriYmComboDataSource
     Inherits ShoriYmComboDataSource
@@ -59,7 +59,7 @@ Public Class KeiriShoriYmComboDataSource
 End Class
 
 ''' <summary>
-''' 受給の処理月(JF000)
+''' JF000の処理月
 ''' </summary>
 Public Class JukiShoriYmComboDataSource
     Inherits ShoriYmComboDataSource

@@ -7,17 +7,17 @@
 Public Class ELREZOConnectionInfo
 
     ''' <summary>
-    ''' 共通データベース(CF000)
+    ''' CF000のデータベース
     ''' </summary>
     Public Shared Property ConnectionStringCom As String
 
     ''' <summary>
-    ''' 経理データベース(KF02、KF03)
+    ''' KF02、KF03のデータベース
     ''' </summary>
     Public Shared Property ConnectionStringKei As String
 
     ''' <summary>
-    ''' 受給データベース(JF000)
+    ''' JF000のデータベース
     ''' </summary>
     Public Shared Property ConnectionStringJuk As String
 
