@@ -12,12 +12,12 @@ Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' パスワードダイアログを開き、戻された新しいパスワードを表示する
+    ''' パスワードダイアログを開き、結果と戻された新しいパスワードを表示する
     ''' </summary>
     Private Sub btnPassword_Click(sender As Object, e As RoutedEventArgs) Handles btnPassword.Click
         Dim dlgPassword As New ElrezoPasswordDaialog With {.OldPassword = "old", .Owner = Me}
-        dlgPassword.ShowDialog()
-        txtResult.Text = String.Format("NewPassword: {0}", dlgPassword.NewPassword)
+        Dim blnResult As Boolean = dlgPassword.ShowDialog().GetValueOrDefault()
+        txtResult.Text = String.Format("{0}: NewPassword {1}", blnResult, dlgPassword.NewPassword)
     End Sub
 
 End Class

@@ -64,20 +64,22 @@ Public Class ElrezoCtrlYJP
 
             'コンボボックスの初期値設定
             '年号値
-            For Each myrow As DataRow In myctrl.m_dtbCF000.Rows
+            If Not IsNothing(myctrl.m_dtbCF000) Then
+                For Each myrow As DataRow In myctrl.m_dtbCF000.Rows
 
-                ' Columns 年号1 to 5 hold each era's range as yyyymmdd numbers. Exit For ends only
-                ' this column loop, so the first matching column wins, though a later row can
-                ' still overwrite it.
-                For i As Integer = 1 To 5
-                    If intYMD >= CnvCInt(myrow(String.Format("年号{0}西暦日付範囲開始年月日", i)), 0) AndAlso
-                        intYMD <= CnvCInt(myrow(String.Format("年号{0}西暦日付範囲終了年月日", i)), 0) Then
-                        myctrl.xcmbNengo.Value = i
-                        Exit For
-                    End If
+                    ' Columns 年号1 to 5 hold each era's range as yyyymmdd numbers. Exit For ends only
+                    ' this column loop, so the first matching column wins, though a later row can
+                    ' still overwrite it.
+                    For i As Integer = 1 To 5
+                        If intYMD >= CnvCInt(myrow(String.Format("年号{0}西暦日付範囲開始年月日", i)), 0) AndAlso
+                            intYMD <= CnvCInt(myrow(String.Format("年号{0}西暦日付範囲終了年月日", i)), 0) Then
+                            myctrl.xcmbNengo.Value = i
+                            Exit For
+                        End If
+                    Next
+
                 Next
-
-            Next
+            End If
 
             '年(印字年値)
             myctrl.xcmbYear.Value = Year

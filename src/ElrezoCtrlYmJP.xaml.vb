@@ -46,19 +46,21 @@ Public Class ElrezoCtrlYmJP
         ' fails to parse and goes to the reset branch below.
         If Date.TryParse(String.Format("{0:0000/00}", iYmd), parsedDate) Then
             YmdDate = parsedDate
-            For Each drv As DataRow In dd.m_dtbCF000.Rows
-                For i As Integer = 1 To 5
-                    ' The first day of the month as yyyymmdd (202405 gives 20240501) is checked
-                    ' against each era's start and end dates. Exit For leaves only the era loop.
-                    If (iYmd * 100 + 1) >= CKRBASELIBRARY.ElrezoFunc.CnvCInt(drv($"年号{i}西暦日付範囲開始年月日"), 0) AndAlso
-                       (iYmd * 100 + 1) <= CKRBASELIBRARY.ElrezoFunc.CnvCInt(drv($"年号{i}西暦日付範囲終了年月日"), 0) Then
-                        ' Setting the era rebuilds the year list and selects its "--" entry, so
-                        ' year and month must be set after it.
-                        CType(dd.xcmbNengo, ValueEditor).Value = i
-                        Exit For
-                    End If
+            If Not IsNothing(dd.m_dtbCF000) Then
+                For Each drv As DataRow In dd.m_dtbCF000.Rows
+                    For i As Integer = 1 To 5
+                        ' The first day of the month as yyyymmdd (202405 gives 20240501) is checked
+                        ' against each era's start and end dates. Exit For leaves only the era loop.
+                        If (iYmd * 100 + 1) >= CKRBASELIBRARY.ElrezoFunc.CnvCInt(drv($"年号{i}西暦日付範囲開始年月日"), 0) AndAlso
+                           (iYmd * 100 + 1) <= CKRBASELIBRARY.ElrezoFunc.CnvCInt(drv($"年号{i}西暦日付範囲終了年月日"), 0) Then
+                            ' Setting the era rebuilds the year list and selects its "--" entry, so
+                            ' year and month must be set after it.
+                            CType(dd.xcmbNengo, ValueEditor).Value = i
+                            Exit For
+                        End If
+                    Next
                 Next
-            Next
+            End If
             CType(dd.xcmbYear, ValueEditor).Value = Year
             CType(dd.xcmbMonth, ValueEditor).Value = Month
 

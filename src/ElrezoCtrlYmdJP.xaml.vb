@@ -53,16 +53,19 @@ Partial Public Class ElrezoCtrlYmdJP
             ' Eras 1 to 5 are checked against inclusive start and end dates from the settings row.
             ' Exit For leaves only the era loop. If no era matches, the era combo keeps its
             ' previous value.
-            For Each dr As DataRow In YmdDtl.m_dtbCF000.Rows
-                For iLoop = 1 To 5
-                    If ElrezoFunc.CnvCInt(dr(String.Format("年号{0}西暦日付範囲開始年月日", iLoop)), 0) <= iYmd AndAlso ElrezoFunc.CnvCInt(dr(String.Format("年号{0}西暦日付範囲終了年月日", iLoop)), 0) >= iYmd Then
-                        YmdDtl.xcmbNengo.Value = iLoop
-                        Exit For
-                    End If
+            If Not IsNothing(YmdDtl.m_dtbCF000) Then
+                For Each dr As DataRow In YmdDtl.m_dtbCF000.Rows
+                    For iLoop = 1 To 5
+                        If ElrezoFunc.CnvCInt(dr(String.Format("年号{0}西暦日付範囲開始年月日", iLoop)), 0) <= iYmd AndAlso ElrezoFunc.CnvCInt(dr(String.Format("年号{0}西暦日付範囲終了年月日", iLoop)), 0) >= iYmd Then
+                            YmdDtl.xcmbNengo.Value = iLoop
+                            Exit For
+                        End If
+                    Next
                 Next
-            Next
+            End If
             YmdDtl.xcmbYear.Value = Year
             YmdDtl.xcmbMonth.Value = Month
+            YmdDtl.SetDayList()
             YmdDtl.xcmbDay.Value = Day
 
         Else

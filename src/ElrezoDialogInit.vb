@@ -96,12 +96,12 @@ Public Class ElrezoDialogInit
 
             Dim intLength As Integer '最大文字数
             ' The tooltip and length limit are read from the XamTextEditor that presents this
-            ' cell, so the cell must be shown by that editor.
-            Dim txtEditor As Infragistics.Windows.Editors.XamTextEditor = TryCast(CType(Infragistics.Windows.DataPresenter.CellValuePresenter.FromCell(p_celSubject), Infragistics.Windows.Editors.ValuePresenter).Editor, Infragistics.Windows.Editors.XamTextEditor)
+            ' cell. A cell not shown by that editor opens with no tooltip and no limit.
+            Dim txtEditor As Infragistics.Windows.Editors.XamTextEditor = TryCast(CType(Infragistics.Windows.DataPresenter.CellValuePresenter.FromCell(p_celSubject), Infragistics.Windows.Editors.ValuePresenter)?.Editor, Infragistics.Windows.Editors.XamTextEditor)
             With txtEditor
 
                 'ツールチップ
-                If Not IsNothing(.ToolTip) AndAlso Not String.IsNullOrEmpty(.ToolTip.ToString) Then
+                If Not IsNothing(txtEditor) AndAlso Not IsNothing(.ToolTip) AndAlso Not String.IsNullOrEmpty(.ToolTip.ToString) Then
                     strToolTip = .ToolTip.ToString
                 End If
 

@@ -39,6 +39,7 @@ Public Class ElrezoPasswordDaialog
             ' for correction.
             If CheckInputs() Then
                 NewPassword = xtxtPassword.Password
+                Me.DialogResult = True
                 CheckEditMode()
             End If
         Catch ex As Exception
@@ -71,7 +72,7 @@ Public Class ElrezoPasswordDaialog
         ' Only equality is checked, so an empty new password with an empty confirmation passes.
         If (xtxtPassword.Password <> xtxtKakninPw.Password) Then
             xtxtPassword.Focus()
-            CKRBASELIBRARY.ElrezoMessage.ShowInfomation("システムパスワードと入力確認が一致しません。\nもう一度入力してください。")
+            CKRBASELIBRARY.ElrezoMessage.ShowInfomation("システムパスワードと入力確認が一致しません。" & vbCrLf & "もう一度入力してください。")
             Return False
         End If
 
