@@ -58,7 +58,7 @@ Partial Public Class ElrezoComboMiharaiKamoku
 
     ' スーパークラスのSelectionChangedをhiding
     Shadows Event SelectionChanged(ByVal sender As Object, ByVal e As Infragistics.Controls.Editors.SelectionChangedEventArgs)
-    Private Sub xcmbShoriYM_SelectionChanged(ByVal sender As Object, ByVal e As Infragistics.Controls.Editors.SelectionChangedEventArgs) Handles xcmbMiharaiKamoku.SelectionChanged
+    Private Sub xcmbMiharaiKamoku_SelectionChanged(ByVal sender As Object, ByVal e As Infragistics.Controls.Editors.SelectionChangedEventArgs) Handles xcmbMiharaiKamoku.SelectionChanged
         ' 科目の変更をプロパティにセット
         IsMiharaiKamoku = ElrezoFunc.CnvCInt(xcmbMiharaiKamoku.SelectedValue, 0)
 
