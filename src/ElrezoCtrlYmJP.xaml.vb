@@ -55,23 +55,23 @@ Public Class ElrezoCtrlYmJP
                            (iYmd * 100 + 1) <= CKRBASELIBRARY.ElrezoFunc.CnvCInt(drv($"年号{i}西暦日付範囲終了年月日"), 0) Then
                             ' Setting the era rebuilds the year list and selects its "--" entry, so
                             ' year and month must be set after it.
-                            CType(dd.xcmbNengo, ValueEditor).Value = i
+                            dd.xcmbNengo.Value = i
                             Exit For
                         End If
                     Next
                 Next
             End If
-            CType(dd.xcmbYear, ValueEditor).Value = Year
-            CType(dd.xcmbMonth, ValueEditor).Value = Month
+            dd.xcmbYear.Value = Year
+            dd.xcmbMonth.Value = Month
 
         Else
             ' A "0" written by this control itself leaves the current selections as they are. Only
             ' an outside zero clears them.
             If (iYmd = 0) AndAlso (IsYmdBindingChanged = False) Then
                 YmdDate = Nothing
-                CType(dd.xcmbNengo, ValueEditor).Value = 0
-                CType(dd.xcmbYear, ValueEditor).Value = 0
-                CType(dd.xcmbMonth, ValueEditor).Value = 0
+                dd.xcmbNengo.Value = 0
+                dd.xcmbYear.Value = 0
+                dd.xcmbMonth.Value = 0
             End If
         End If
         IsInitialCombo = False

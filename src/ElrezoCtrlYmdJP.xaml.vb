@@ -133,7 +133,7 @@ Partial Public Class ElrezoCtrlYmdJP
 
         End Get
         Set(value As String)
-            SetValue(YmdProperty, CStr(value))
+            SetValue(YmdProperty, value)
         End Set
     End Property
 

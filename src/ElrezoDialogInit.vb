@@ -87,9 +87,9 @@ Public Class ElrezoDialogInit
             End If
 
             If p_blnTitleAdd Then
-                ' With p_blnTitleAdd the field's label replaces p_strTitle. The cast throws, and
-                ' so returns False, when the field is not a FieldItem.
-                strTitle = CType(p_celSubject.Field, Infragistics.Windows.DataPresenter.FieldItem).Label.ToString
+                ' With p_blnTitleAdd the field's label replaces p_strTitle. A field with no label
+                ' throws, and so returns False.
+                strTitle = p_celSubject.Field.Label.ToString
             Else
                 strTitle = p_strTitle
             End If
@@ -97,7 +97,7 @@ Public Class ElrezoDialogInit
             Dim intLength As Integer '最大文字数
             ' The tooltip and length limit are read from the XamTextEditor that presents this
             ' cell. A cell not shown by that editor opens with no tooltip and no limit.
-            Dim txtEditor As Infragistics.Windows.Editors.XamTextEditor = TryCast(CType(Infragistics.Windows.DataPresenter.CellValuePresenter.FromCell(p_celSubject), Infragistics.Windows.Editors.ValuePresenter)?.Editor, Infragistics.Windows.Editors.XamTextEditor)
+            Dim txtEditor As Infragistics.Windows.Editors.XamTextEditor = TryCast(Infragistics.Windows.DataPresenter.CellValuePresenter.FromCell(p_celSubject)?.Editor, Infragistics.Windows.Editors.XamTextEditor)
             With txtEditor
 
                 'ツールチップ
@@ -157,7 +157,7 @@ Public Class ElrezoDialogInit
             End If
 
             If p_blnTitleAdd Then
-                strTitle = CType(p_celSubject.Field, Infragistics.Windows.DataPresenter.FieldItem).Label.ToString
+                strTitle = p_celSubject.Field.Label.ToString
             Else
                 strTitle = p_strTitle
             End If

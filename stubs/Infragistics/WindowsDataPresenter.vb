@@ -5,12 +5,8 @@ Imports Infragistics.Windows.Editors
 
 Namespace Infragistics.Windows.DataPresenter
 
-    Public Class FieldItem
-        Public Property Label As Object
-    End Class
-
     Public Class Field
-        Inherits FieldItem
+        Public Property Label As Object
     End Class
 
     Public Class Cell
