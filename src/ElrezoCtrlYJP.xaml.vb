@@ -155,7 +155,6 @@ Public Class ElrezoCtrlYJP
                 Return
             End If
 
-            Dim msg As String = String.Format("")
             Dim obj As XamComboEditor = CType(sender, XamComboEditor)
 
             If obj.SelectedIndex = -1 Then

@@ -132,8 +132,6 @@ Public Class ElrezoCtrlYmJP
                 Exit Sub
             End If
 
-            Dim sMsg = String.Format("")
-
             Dim ctl As XamComboEditor = CType(sender, XamComboEditor)
 
 

@@ -206,7 +206,6 @@ Partial Public Class ElrezoCtrlYmdJP
 
     Private Sub xcmbYMD_SelectedItemChanged(sender As Object, e As RoutedPropertyChangedEventArgs(Of Object)) Handles xcmbYear.SelectedItemChanged, xcmbMonth.SelectedItemChanged, xcmbDay.SelectedItemChanged
         Try
-            Dim dbgStr As String
             Dim YearVal As YmdComboItems
             Dim MonthVal As YmdComboItems
             Dim DayVal As YmdComboItems
@@ -216,13 +215,7 @@ Partial Public Class ElrezoCtrlYmdJP
                 Exit Sub
             End If
 
-            dbgStr = String.Format("")
-
             Dim baseCmb As Infragistics.Windows.Editors.XamComboEditor = sender
-            Dim intNengo As Integer
-            Dim intYear As Integer
-            Dim intMonth As Integer
-            Dim intDay As Integer
 
             ' A replaced item list leaves no selection, so the combo falls back to the "--"
             ' placeholder.
