@@ -34,9 +34,9 @@ Public Class ElrezoCtrlYmJP
 
     Private Shared Sub OnYmdChanged(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
 
-        Dim dd As ElrezoCtrlYmJP = CType(d, ElrezoCtrlYmJP)
+        Dim myctrl As ElrezoCtrlYmJP = CType(d, ElrezoCtrlYmJP)
 
-        Dim iYmd As Integer = CKRBASELIBRARY.ElrezoFunc.CnvCInt(dd.Ym, 0)
+        Dim iYmd As Integer = CKRBASELIBRARY.ElrezoFunc.CnvCInt(myctrl.Ym, 0)
         ' While this flag is set, the year and month handler does not write Ym back. It is Shared,
         ' so every instance sees it.
         IsInitialCombo = True
@@ -46,8 +46,8 @@ Public Class ElrezoCtrlYmJP
         ' fails to parse and goes to the reset branch below.
         If Date.TryParse(String.Format("{0:0000/00}", iYmd), parsedDate) Then
             YmdDate = parsedDate
-            If Not IsNothing(dd.m_dtbCF000) Then
-                For Each drv As DataRow In dd.m_dtbCF000.Rows
+            If Not IsNothing(myctrl.m_dtbCF000) Then
+                For Each drv As DataRow In myctrl.m_dtbCF000.Rows
                     For i As Integer = 1 To 5
                         ' The first day of the month as yyyymmdd (202405 gives 20240501) is checked
                         ' against each era's start and end dates. Exit For leaves only the era loop.
@@ -55,23 +55,23 @@ Public Class ElrezoCtrlYmJP
                            (iYmd * 100 + 1) <= CKRBASELIBRARY.ElrezoFunc.CnvCInt(drv($"年号{i}西暦日付範囲終了年月日"), 0) Then
                             ' Setting the era rebuilds the year list and selects its "--" entry, so
                             ' year and month must be set after it.
-                            dd.xcmbNengo.Value = i
+                            myctrl.xcmbNengo.Value = i
                             Exit For
                         End If
                     Next
                 Next
             End If
-            dd.xcmbYear.Value = Year
-            dd.xcmbMonth.Value = Month
+            myctrl.xcmbYear.Value = Year
+            myctrl.xcmbMonth.Value = Month
 
         Else
             ' A "0" written by this control itself leaves the current selections as they are. Only
             ' an outside zero clears them.
             If (iYmd = 0) AndAlso (IsYmdBindingChanged = False) Then
                 YmdDate = Nothing
-                dd.xcmbNengo.Value = 0
-                dd.xcmbYear.Value = 0
-                dd.xcmbMonth.Value = 0
+                myctrl.xcmbNengo.Value = 0
+                myctrl.xcmbYear.Value = 0
+                myctrl.xcmbMonth.Value = 0
             End If
         End If
         IsInitialCombo = False

@@ -18,7 +18,7 @@ Public Class ElrezoDialogContentEdit
         InitializeComponent()
     End Sub
 
-    Private Sub NaiyoEditDialog_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+    Private Sub ElrezoDialogContentEdit_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         Try
             Dim BaseTitle As String = Me.Title      'Windowクラスの元々のタイトル
             If String.IsNullOrEmpty(AdditionalTitle) = False Then

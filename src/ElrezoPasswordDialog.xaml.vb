@@ -40,7 +40,7 @@ Public Class ElrezoPasswordDaialog
             If CheckInputs() Then
                 NewPassword = xtxtPassword.Password
                 Me.DialogResult = True
-                CheckEditMode()
+                CloseDialog()
             End If
         Catch ex As Exception
             CKRBASELIBRARY.ElrezoMessage.ShowErrorMessage(ex, "")
@@ -49,7 +49,7 @@ Public Class ElrezoPasswordDaialog
 
     Private Sub elrezoDialogButton_OnCancelClick(sender As Object, e As RoutedEventArgs) Handles elrezoDialogButton.OnCancelClick
         Try
-            CheckEditMode()
+            CloseDialog()
         Catch ex As Exception
             CKRBASELIBRARY.ElrezoMessage.ShowErrorMessage(ex, "")
         End Try
@@ -82,10 +82,10 @@ Public Class ElrezoPasswordDaialog
 
 #Region " UI制御関数 "
     ''' <summary>
-    ''' Closes only when SetFocus is True, which is the default both callers rely on.
+    ''' Closes only when IsClose is True, which is the default both callers rely on.
     ''' </summary>
-    Private Sub CheckEditMode(Optional SetFocus As Boolean = True)
-        If SetFocus = True Then
+    Private Sub CloseDialog(Optional IsClose As Boolean = True)
+        If IsClose = True Then
             Me.Close()
         End If
     End Sub

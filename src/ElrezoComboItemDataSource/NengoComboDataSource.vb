@@ -55,15 +55,15 @@ Public Class NengoComboDataSource
                         While datareader.Read
                             ' Slots run from 5 down to 1, so the list holds eras in descending
                             ' slot order. Slots with a blank name are skipped.
-                            For IntOf As Integer = 5 To 1 Step -1
-                                If String.IsNullOrEmpty(CnvCStr(datareader(String.Format("年号{0}年号名称", IntOf)), "")) = False Then
+                            For intNengoNo As Integer = 5 To 1 Step -1
+                                If String.IsNullOrEmpty(CnvCStr(datareader(String.Format("年号{0}年号名称", intNengoNo)), "")) = False Then
                                     itemNengo = New NengoComboItems
-                                    itemNengo.SelectValue = IntOf
-                                    itemNengo.NengoName = CnvCStr(datareader(String.Format("年号{0}年号名称", IntOf)), "")
+                                    itemNengo.SelectValue = intNengoNo
+                                    itemNengo.NengoName = CnvCStr(datareader(String.Format("年号{0}年号名称", intNengoNo)), "")
                                     ' A null conversion value or date bound becomes 0.
-                                    itemNengo.ConvValue = CnvCInt(datareader(String.Format("年号{0}西暦変換数値", IntOf)), 0)
-                                    itemNengo.StartDay = CnvCInt(datareader(String.Format("年号{0}西暦日付範囲開始年月日", IntOf)), 0)
-                                    itemNengo.EndDay = CnvCInt(datareader(String.Format("年号{0}西暦日付範囲終了年月日", IntOf)), 0)
+                                    itemNengo.ConvValue = CnvCInt(datareader(String.Format("年号{0}西暦変換数値", intNengoNo)), 0)
+                                    itemNengo.StartDay = CnvCInt(datareader(String.Format("年号{0}西暦日付範囲開始年月日", intNengoNo)), 0)
+                                    itemNengo.EndDay = CnvCInt(datareader(String.Format("年号{0}西暦日付範囲終了年月日", intNengoNo)), 0)
                                     listNengo.Add(itemNengo)
                                 End If
                             Next
