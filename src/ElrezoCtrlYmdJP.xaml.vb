@@ -143,7 +143,7 @@ Partial Public Class ElrezoCtrlYmdJP
     '''</summary>
     Private Const DefaultShortFormat As Boolean = False
 
-    Private _IsShortFormat As Boolean = False
+    Private _IsShortFormat As Boolean = DefaultShortFormat
     <DefaultValue(DefaultShortFormat)> _
     Public Property IsShortFormat As Boolean
         Get
